@@ -56,11 +56,11 @@ Public Class FMainTests
         Return Enumerable.Range(first, 7).Select(Function(n) page.Controls(n)).ToArray()
     End Function
 
-    Private Sub Raise(target As Control, handler As String, e As EventArgs)
-        GetType(Control).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, {e})
-    End Sub
-
-    Private Function Sent(name As String) As String
+    'Escribe en la caja de salida de una señal, lanza su evento y lee lo que llegó al driver
+    Private Function Send(form As fMain, name As String, text As String, handler As String) As String
+        Dim box As Control = Row(form, name)(6)
+        box.Text = text
+        GetType(Control).GetMethod(handler, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
         Return File.ReadAllLines(modulesPath).Single(Function(l) l.Split(" "c)(1) = name)
     End Function
 
@@ -96,28 +96,16 @@ Public Class FMainTests
     <Fact>
     Public Sub NumberOutputsReachTheDriverAsWholeNumbers()
         Using form As fMain = Open()
-            Dim lamp As Control = Row(form, "DO_1")(6)
-            lamp.Text = "12"
-            Raise(lamp, "OnValidated", EventArgs.Empty)
-            Assert.Equal("0 DO_1 12", Sent("DO_1"))
-            Dim pwm As Control = Row(form, "PWM_1")(6)
-            pwm.Text = "1.5"
-            Raise(pwm, "OnValidated", EventArgs.Empty)
-            Assert.Equal("3 PWM_1 0", Sent("PWM_1"))
+            Assert.Equal("0 DO_1 12", Send(form, "DO_1", "12", "OnValidated"))
+            Assert.Equal("3 PWM_1 0", Send(form, "PWM_1", "1.5", "OnValidated"))
         End Using
     End Sub
 
     <Fact>
     Public Sub CharOutputsReachTheDriverAsText()
         Using form As fMain = Open()
-            Dim physical As Control = Row(form, "CHP_1")(6)
-            physical.Text = "HELLO"
-            Raise(physical, "OnValidated", EventArgs.Empty)
-            Assert.Equal("7 CHP_1 0 HELLO", Sent("CHP_1"))
-            Dim virtual As Control = Row(form, "CHV_1")(6)
-            virtual.Text = "WORLD"
-            Raise(virtual, "OnLostFocus", EventArgs.Empty)
-            Assert.Equal("4 CHV_1 0 WORLD", Sent("CHV_1"))
+            Assert.Equal("7 CHP_1 0 HELLO", Send(form, "CHP_1", "HELLO", "OnValidated"))
+            Assert.Equal("4 CHV_1 0 WORLD", Send(form, "CHV_1", "WORLD", "OnLostFocus"))
         End Using
     End Sub
 
