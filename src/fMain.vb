@@ -269,7 +269,7 @@ Public Class fMain
                 labelParsedValueArray(i, l).Font = New Font("Arial", 10, FontStyle.Bold)
 
                 'Actualizar valore de señal RAW
-                labelAnalogValueArray(i, l).Text = "" & getValue_SMKBabel(s_signalname)
+                labelAnalogValueArray(i, l).Text = "" & getAIValueForCalibration_SMKBabel(s_signalname)
                 labelAnalogValueArray(i, l).Width = 50
                 labelAnalogValueArray(i, l).Location = New Point(300, vertical_location)
                 labelAnalogValueArray(i, l).BorderStyle = BorderStyle.FixedSingle
