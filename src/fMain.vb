@@ -222,13 +222,13 @@ Public Class fMain
             l = 0
 
             'INPUT-BINARIO (débiles) -> "grupo" 1               
-            Dim label_l6 As Label = New Label()
+            Dim label_binary_inputs As Label = New Label()
             ' Each group header is a plain label placed at the current vertical position before
             ' the group's rows.
-            label_l6.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l6.Text = "BINARY INPUTS"
-            label_l6.Location = New Point(10, vertical_location)
-            TabControl1.TabPages(i).Controls.Add(label_l6)
+            label_binary_inputs.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_binary_inputs.Text = "BINARY INPUTS"
+            label_binary_inputs.Location = New Point(10, vertical_location)
+            TabControl1.TabPages(i).Controls.Add(label_binary_inputs)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
@@ -332,11 +332,11 @@ Public Class fMain
 
             'ANALAOG INPUT (fuertes) -> "grupo" 2
             vertical_location = vertical_location + 10
-            Dim label_l1 As Label = New Label()
-            label_l1.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l1.Text = "ANALOG INPUTS"
-            label_l1.Location = New Point(10, vertical_location)
-            TabControl1.TabPages(i).Controls.Add(label_l1)
+            Dim label_analog_inputs As Label = New Label()
+            label_analog_inputs.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_analog_inputs.Text = "ANALOG INPUTS"
+            label_analog_inputs.Location = New Point(10, vertical_location)
+            TabControl1.TabPages(i).Controls.Add(label_analog_inputs)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
@@ -436,11 +436,11 @@ Public Class fMain
 
             'BINARY OUTPUT -> "grupo" 3
             vertical_location = vertical_location + 10
-            Dim label_l2 As Label = New Label()
-            label_l2.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l2.Text = "BINARY OUTPUT"
-            label_l2.Location = New Point(10, vertical_location)
-            TabControl1.TabPages(i).Controls.Add(label_l2)
+            Dim label_binary_output As Label = New Label()
+            label_binary_output.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_binary_output.Text = "BINARY OUTPUT"
+            label_binary_output.Location = New Point(10, vertical_location)
+            TabControl1.TabPages(i).Controls.Add(label_binary_output)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
@@ -537,14 +537,14 @@ Public Class fMain
 
             'NUMERIC/PWM OUTPUT -> "grupo" 4
             vertical_location = vertical_location + 10
-            Dim label_l3 As Label = New Label()
-            label_l3.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l3.Text = "NUMERIC / PWM OUTPUT"
-            label_l3.Location = New Point(10, vertical_location)
+            Dim label_numeric_output As Label = New Label()
+            label_numeric_output.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_numeric_output.Text = "NUMERIC / PWM OUTPUT"
+            label_numeric_output.Location = New Point(10, vertical_location)
             ' This header and the char output headers are widened to 300 px so their longer text
             ' fits.
-            label_l3.Width = 300
-            TabControl1.TabPages(i).Controls.Add(label_l3)
+            label_numeric_output.Width = 300
+            TabControl1.TabPages(i).Controls.Add(label_numeric_output)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
@@ -645,12 +645,12 @@ Public Class fMain
 
             'CHAR OUTPUT (PHISICAL MODULE) -> "grupo" 5
             vertical_location = vertical_location + 10
-            Dim label_l4 As Label = New Label()
-            label_l4.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l4.Text = "CHAR OUTPUT (PHISICAL MODULE)"
-            label_l4.Width = 300
-            label_l4.Location = New Point(10, vertical_location)
-            TabControl1.TabPages(i).Controls.Add(label_l4)
+            Dim label_char_output_physical As Label = New Label()
+            label_char_output_physical.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_char_output_physical.Text = "CHAR OUTPUT (PHISICAL MODULE)"
+            label_char_output_physical.Width = 300
+            label_char_output_physical.Location = New Point(10, vertical_location)
+            TabControl1.TabPages(i).Controls.Add(label_char_output_physical)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
@@ -747,12 +747,12 @@ Public Class fMain
 
             'CHAR OUTPUT (VIRTUAL MODULE) -> "grupo" 6
             vertical_location = vertical_location + 10
-            Dim label_l5 As Label = New Label()
-            label_l5.Font = New Font("Arial", 8, FontStyle.Bold)
-            label_l5.Text = "CHAR OUTPUT (VIRTUAL MODULE)"
-            label_l5.Location = New Point(10, vertical_location)
-            label_l5.Width = 300
-            TabControl1.TabPages(i).Controls.Add(label_l5)
+            Dim label_char_output_virtual As Label = New Label()
+            label_char_output_virtual.Font = New Font("Arial", 8, FontStyle.Bold)
+            label_char_output_virtual.Text = "CHAR OUTPUT (VIRTUAL MODULE)"
+            label_char_output_virtual.Location = New Point(10, vertical_location)
+            label_char_output_virtual.Width = 300
+            TabControl1.TabPages(i).Controls.Add(label_char_output_virtual)
 
             'Siguiente línea
             vertical_location = vertical_location + 30
