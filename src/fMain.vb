@@ -855,11 +855,11 @@ Public Class fMain
 
     End Sub
 
-    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.LostFocus
+    Private Sub Label1_LostFocus(sender As Object, e As EventArgs) Handles Label1.LostFocus
 
     End Sub
 
-    Private Sub Label3_Click(sender As Object, e As EventArgs) Handles Label3.LostFocus
+    Private Sub Label3_LostFocus(sender As Object, e As EventArgs) Handles Label3.LostFocus
 
     End Sub
 
