@@ -187,7 +187,6 @@ Public Class fMain
         'Declaración
         Dim i As Integer = 0
         Dim j As Integer 'Variable de control de _row
-        Dim k As Integer 'Contador de __signals
         Dim l As Integer 'Contador acumulado de signals para arrays
         Dim vertical_location As Integer
 
@@ -904,9 +903,6 @@ Public Class fMain
     ''' min and max of the slot encoded in the button Name.
     ''' </summary>
     Public Sub calibrateSignal(sender As Object, e As EventArgs)
-
-        Dim i As Integer = 0
-        Dim j As Integer = 0
 
         'Realizar calibración
         Dim arrayText As String
