@@ -19,12 +19,12 @@ Public Class fMain
     Dim st_wheel_type As Integer
 
     ' Arrays para gestionar elementos
-    Dim labelNameArray(20, 200) As Label
     ''' <summary>
     ''' All control arrays share the index pair (module, slot), with bounds 0..20 and 0..200. The
     ''' slot counter runs across all six groups of a module, so one module's signals in total must
     ''' fit in 201 slots, and at most 21 modules fit.
     ''' </summary>
+    Dim labelNameArray(20, 200) As Label
     Dim labelAnalogValueArray(20, 200) As Label
     Dim labelParsedValueArray(20, 200) As Label
     Dim labelMinAnalogValueArray(20, 200) As Label
@@ -186,7 +186,7 @@ Public Class fMain
 
         'Declaración
         Dim i As Integer = 0
-        Dim j As Integer 'Variable de control de _row
+        Dim j As Integer 'Variable de control de row
         Dim l As Integer 'Contador acumulado de signals para arrays
         Dim vertical_location As Integer
 
@@ -848,7 +848,7 @@ Public Class fMain
 
         Next
 
-        'Lanzar el _timer para gestionar el firmware cada XXms
+        'Lanzar el timer para gestionar el firmware cada XXms
         Timer1.Enabled = True
 
 
